@@ -27,9 +27,13 @@ Module mdStartup
         clSystemBoot.InitDpiAwareness()
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
+#If NET Then
         Application.SetHighDpiMode(HighDpiMode.SystemAware)
+#End If
         Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
+#If NET Then
         Application.SetDefaultFont(New Font("Segoe Ui", 8))
+#End If
 
         Try
             ' Type.GetType with throwOnError False returns Nothing when the WPF interop assembly
